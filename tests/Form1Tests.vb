@@ -47,9 +47,8 @@ Public Class Form1Tests
         timer.Dispose()
     End Sub
 
-    ' Clicks a Browse button and picks fileName in Mono's file dialog, or cancels it when fileName is Nothing.
+    ' Clicks a Browse button and answers Mono's file dialog with fileName, or cancels it when fileName is Nothing.
     Private Sub Browse(button As Button, fileName As String)
-        form.Show()
         Answer(AddressOf button.PerformClick,
             Sub(dialog)
                 If fileName IsNot Nothing Then
@@ -57,6 +56,17 @@ Public Class Form1Tests
                 End If
                 dialog.Controls.OfType(Of Button)().Single(Function(b) b.Text = If(fileName Is Nothing, "Cancel", "Open")).PerformClick()
             End Sub)
+    End Sub
+
+    ' A cancelled dialog leaves the box as it was; a chosen file lands in it.
+    Private Sub AssertBrowseFills(button As Button, box As TextBox, fileName As String)
+        File.WriteAllText(Path.Combine(folder, fileName), "")
+        form.Show()
+        box.Text = "typed"
+        Browse(button, Nothing)
+        Assert.Equal("typed", box.Text)
+        Browse(button, Path.Combine(folder, fileName))
+        Assert.Equal(Path.Combine(folder, fileName), box.Text)
     End Sub
 
     ' Writes the files, presses Transform and returns the message it shows.
@@ -89,24 +99,12 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub BrowseMeshPutsTheChosenFileInTheMeshBox()
-        Dim mesh As String = Path.Combine(folder, "box.mesh.xml")
-        File.WriteAllText(mesh, "<mesh/>")
-        form.tbxMesh.Text = "typed"
-        Browse(form.btnBrowseMesh, Nothing)
-        Assert.Equal("typed", form.tbxMesh.Text)
-        Browse(form.btnBrowseMesh, mesh)
-        Assert.Equal(mesh, form.tbxMesh.Text)
+        AssertBrowseFills(form.btnBrowseMesh, form.tbxMesh, "box.mesh.xml")
     End Sub
 
     <Fact>
     Public Sub BrowseMaterialPutsTheChosenFileInTheMaterialBox()
-        Dim material As String = Path.Combine(folder, "box.material")
-        File.WriteAllText(material, "")
-        form.tbxMaterial.Text = "typed"
-        Browse(form.btnBrowseMaterial, Nothing)
-        Assert.Equal("typed", form.tbxMaterial.Text)
-        Browse(form.btnBrowseMaterial, material)
-        Assert.Equal(material, form.tbxMaterial.Text)
+        AssertBrowseFills(form.btnBrowseMaterial, form.tbxMaterial, "box.material")
     End Sub
 
     <Fact>
