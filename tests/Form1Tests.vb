@@ -60,13 +60,14 @@ Public Class Form1Tests
 
     ' A cancelled dialog leaves the box as it was; a chosen file lands in it.
     Private Sub AssertBrowseFills(button As Button, box As TextBox, fileName As String)
-        File.WriteAllText(Path.Combine(folder, fileName), "")
+        Dim chosen As String = Path.Combine(folder, fileName)
+        File.WriteAllText(chosen, "")
         form.Show()
         box.Text = "typed"
         Browse(button, Nothing)
         Assert.Equal("typed", box.Text)
-        Browse(button, Path.Combine(folder, fileName))
-        Assert.Equal(Path.Combine(folder, fileName), box.Text)
+        Browse(button, chosen)
+        Assert.Equal(chosen, box.Text)
     End Sub
 
     ' Writes the files, presses Transform and returns the message it shows.
