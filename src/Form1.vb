@@ -43,8 +43,7 @@ Public Class Form1
 
         'We then loop through every submesh in the source XML document...
         Dim sourceSubmesh As XmlElement
-        ' Each source submesh yields one output submesh per material index, or none if no face
-        ' uses index 0.
+        ' Each source submesh yields one output submesh per material index that its faces use.
         For Each sourceSubmesh In meshDoc.DocumentElement.SelectSingleNode("submeshes").ChildNodes
             'Store the faces and geometry element from the source XML document.
             Dim faces As XmlElement = sourceSubmesh.SelectSingleNode("faces")
@@ -58,36 +57,39 @@ Public Class Form1
 
             'This creates the final loop.  This sucks together all the faces
             'that have a material index equal to the current material.  This
-            'creates a submesh.
-            While selectedFaces.Count <> 0
-                'Add a new submesh to the output XML document.
-                Dim outputSubmesh As XmlElement = submeshes.AppendChild(outputDoc.CreateElement("submesh"))
-                ' A submesh with material "Wood" and index 2 becomes "Wood/Material2".
-                outputSubmesh.SetAttribute("material", sourceSubmesh.GetAttribute("material") & "/Material" & currentMaterialIndex)
-                outputSubmesh.SetAttribute("usesharedvertices", sourceSubmesh.GetAttribute("usesharedvertices"))
-                outputSubmesh.SetAttribute("use32bitindexes", sourceSubmesh.GetAttribute("use32bitindexes"))
-                outputSubmesh.SetAttribute("operationtype", sourceSubmesh.GetAttribute("operationtype"))
-                'Add the faces node that will hold the faces for this submesh.
-                Dim outputFaces As XmlElement = outputSubmesh.AppendChild(outputDoc.CreateElement("faces"))
-                ' Set from the same node list that is copied below, so the count always matches
-                ' the faces written.
-                outputFaces.SetAttribute("count", selectedFaces.Count)
+            'creates a submesh.  It goes on while any face has this material index or a higher one.
+            While faces.SelectNodes("face[@material>=" & currentMaterialIndex & "]").Count <> 0
+                ' An index that no face uses gives no submesh.
+                If selectedFaces.Count <> 0 Then
+                    'Add a new submesh to the output XML document.
+                    Dim outputSubmesh As XmlElement = submeshes.AppendChild(outputDoc.CreateElement("submesh"))
+                    ' A submesh with material "Wood" and index 2 becomes "Wood/Material2".
+                    outputSubmesh.SetAttribute("material", sourceSubmesh.GetAttribute("material") & "/Material" & currentMaterialIndex)
+                    outputSubmesh.SetAttribute("usesharedvertices", sourceSubmesh.GetAttribute("usesharedvertices"))
+                    outputSubmesh.SetAttribute("use32bitindexes", sourceSubmesh.GetAttribute("use32bitindexes"))
+                    outputSubmesh.SetAttribute("operationtype", sourceSubmesh.GetAttribute("operationtype"))
+                    'Add the faces node that will hold the faces for this submesh.
+                    Dim outputFaces As XmlElement = outputSubmesh.AppendChild(outputDoc.CreateElement("faces"))
+                    ' Set from the same node list that is copied below, so the count always matches
+                    ' the faces written.
+                    outputFaces.SetAttribute("count", selectedFaces.Count)
 
-                'We then TAKE the nodes from the original XML file, and copy them into the new XML file.
-                Dim currentFace As XmlElement, copiedFace As XmlElement
-                ' ImportNode copies each face, leaving the source document unchanged while it is
-                ' still being searched.
-                For Each currentFace In selectedFaces
-                    'Import the face from the source XML document into the target XML document.
-                    copiedFace = outputFaces.AppendChild(outputDoc.ImportNode(currentFace, True))
-                    'Here, we remove the material attribute because it's already held in the submesh
-                    'element.
-                    copiedFace.RemoveAttribute("material")
-                Next
+                    'We then TAKE the nodes from the original XML file, and copy them into the new XML file.
+                    Dim currentFace As XmlElement, copiedFace As XmlElement
+                    ' ImportNode copies each face, leaving the source document unchanged while it is
+                    ' still being searched.
+                    For Each currentFace In selectedFaces
+                        'Import the face from the source XML document into the target XML document.
+                        copiedFace = outputFaces.AppendChild(outputDoc.ImportNode(currentFace, True))
+                        'Here, we remove the material attribute because it's already held in the submesh
+                        'element.
+                        copiedFace.RemoveAttribute("material")
+                    Next
 
-                'Now that we have the faces element transferred to the current submesh, we can
-                'import the original geometry element into the current XML mesh.
-                outputSubmesh.AppendChild(outputDoc.ImportNode(geometry, True))
+                    'Now that we have the faces element transferred to the current submesh, we can
+                    'import the original geometry element into the current XML mesh.
+                    outputSubmesh.AppendChild(outputDoc.ImportNode(geometry, True))
+                End If
 
                 'Increment the material index.
                 currentMaterialIndex = currentMaterialIndex + 1

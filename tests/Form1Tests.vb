@@ -148,7 +148,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub TransformSkipsSubmeshesWithoutIndexZeroAndKeepsAnUnclosedLastMaterial()
+    Public Sub TransformKeepsFacesPastAnUnusedIndexAndAnUnclosedLastMaterial()
         Dim mesh As XElement =
             <mesh><submeshes>
                 <submesh material="Stone" usesharedvertices="false" use32bitindexes="false" operationtype="triangle_list">
@@ -156,7 +156,7 @@ Public Class Form1Tests
                     <%= Geometry %>
                 </submesh>
                 <submesh material="Wood" usesharedvertices="false" use32bitindexes="false" operationtype="triangle_list">
-                    <faces count="1"><face v1="0" v2="1" v3="2" material="0"/></faces>
+                    <faces count="2"><face v1="0" v2="1" v3="2" material="0"/><face v1="1" v2="2" v3="0" material="2"/></faces>
                     <%= Geometry %>
                 </submesh>
             </submeshes></mesh>
@@ -164,7 +164,8 @@ Public Class Form1Tests
 
         Assert.Equal("Conversion is complete.", Transform(mesh, material))
 
-        Assert.Equal({"Wood/Material0"}, XElement.Load(form.tbxMesh.Text).<submeshes>.<submesh>.Select(Function(s) s.@material))
+        Dim output As XElement = XElement.Load(form.tbxMesh.Text)
+        Assert.Equal({"Stone/Material1", "Wood/Material0", "Wood/Material2"}, output.<submeshes>.<submesh>.Select(Function(s) s.@material))
         Assert.Equal(material, File.ReadAllText(form.tbxMaterial.Text))
     End Sub
 End Class
