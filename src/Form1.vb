@@ -34,9 +34,13 @@ Public Class Form1
         'Then, it creates another XmlDocument object in which it will write out the final content.
         'Here, the root element is added to it.
         Dim outputDoc As XmlDocument = New XmlDocument()
-        ' The output root holds only the new submeshes, so nothing else under the source mesh
-        ' element is carried over when the file is saved back.
+        ' The output root holds the source's shared vertices, if it has any, and the new submeshes;
+        ' nothing else under the source mesh element is carried over when the file is saved back.
         outputDoc.AppendChild(outputDoc.CreateElement("mesh"))
+        Dim sharedGeometry As XmlElement = meshDoc.DocumentElement.SelectSingleNode("sharedgeometry")
+        If Not (sharedGeometry Is Nothing) Then
+            outputDoc.DocumentElement.AppendChild(outputDoc.ImportNode(sharedGeometry, True))
+        End If
 
         'This element will be used to hold the new submeshes we will create.
         Dim submeshes As XmlElement = outputDoc.DocumentElement.AppendChild(outputDoc.CreateElement("submeshes"))
@@ -87,8 +91,11 @@ Public Class Form1
                     Next
 
                     'Now that we have the faces element transferred to the current submesh, we can
-                    'import the original geometry element into the current XML mesh.
-                    outputSubmesh.AppendChild(outputDoc.ImportNode(geometry, True))
+                    'import the original geometry element into the current XML mesh, unless the
+                    'submesh uses the shared vertices and has none of its own.
+                    If Not (geometry Is Nothing) Then
+                        outputSubmesh.AppendChild(outputDoc.ImportNode(geometry, True))
+                    End If
                 End If
 
                 'Increment the material index.

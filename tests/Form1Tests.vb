@@ -148,12 +148,11 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub TransformKeepsFacesPastAnUnusedIndexAndAnUnclosedLastMaterial()
+    Public Sub TransformKeepsFacesPastAnUnusedIndexSharedVerticesAndAnUnclosedLastMaterial()
         Dim mesh As XElement =
-            <mesh><submeshes>
-                <submesh material="Stone" usesharedvertices="false" use32bitindexes="false" operationtype="triangle_list">
+            <mesh><sharedgeometry vertexcount="3"><%= Geometry.Elements() %></sharedgeometry><submeshes>
+                <submesh material="Stone" usesharedvertices="true" use32bitindexes="false" operationtype="triangle_list">
                     <faces count="1"><face v1="0" v2="1" v3="2" material="1"/></faces>
-                    <%= Geometry %>
                 </submesh>
                 <submesh material="Wood" usesharedvertices="false" use32bitindexes="false" operationtype="triangle_list">
                     <faces count="2"><face v1="0" v2="1" v3="2" material="0"/><face v1="1" v2="2" v3="0" material="2"/></faces>
@@ -166,6 +165,7 @@ Public Class Form1Tests
 
         Dim output As XElement = XElement.Load(form.tbxMesh.Text)
         Assert.Equal({"Stone/Material1", "Wood/Material0", "Wood/Material2"}, output.<submeshes>.<submesh>.Select(Function(s) s.@material))
+        Assert.Equal(mesh.<sharedgeometry>.Single().ToString(), output.<sharedgeometry>.Single().ToString())
         Assert.Equal(material, File.ReadAllText(form.tbxMaterial.Text))
     End Sub
 End Class
