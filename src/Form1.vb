@@ -132,30 +132,33 @@ Public Class Form1
 
         FileOpen(1, tbxMaterial.Text, OpenMode.Input, OpenAccess.Default)
 
-        Do
-            currentMaterial = ""
-            currentLine = ""
+        ' The file is closed even when a line can't be read, so that file number 1 is free again.
+        Try
+            Do
+                currentMaterial = ""
+                currentLine = ""
 
-            ' Closing lines of nested blocks also end a chunk, so duplicates are matched chunk by
-            ' chunk.
-            Do Until currentLine = "}"
-                currentLine = LineInput(1)
+                ' Closing lines of nested blocks also end a chunk, so duplicates are matched chunk by
+                ' chunk.
+                Do Until currentLine = "}"
+                    currentLine = LineInput(1)
 
-                ' The stored line breaks are what separate lines on output, since Print adds none.
-                currentMaterial = currentMaterial & currentLine & Chr(13) & Chr(10)
+                    ' The stored line breaks are what separate lines on output, since Print adds none.
+                    currentMaterial = currentMaterial & currentLine & Chr(13) & Chr(10)
 
-                ' Ends a final chunk that has no closing brace, and that chunk is still kept.
-                If EOF(1) = True Then
-                    Exit Do
+                    ' Ends a final chunk that has no closing brace, and that chunk is still kept.
+                    If EOF(1) = True Then
+                        Exit Do
+                    End If
+                Loop
+
+                If materialList.Contains(currentMaterial) = False Then
+                    materialList.Add(currentMaterial)
                 End If
-            Loop
-
-            If materialList.Contains(currentMaterial) = False Then
-                materialList.Add(currentMaterial)
-            End If
-        Loop Until EOF(1) = True
-
-        FileClose(1)
+            Loop Until EOF(1) = True
+        Finally
+            FileClose(1)
+        End Try
 
         ' Opening for output truncates the file, which is why it is closed for reading first.
         FileOpen(1, tbxMaterial.Text, OpenMode.Output, OpenAccess.Default)
