@@ -144,7 +144,7 @@ Public Class Form1
                     currentLine = LineInput(1)
 
                     ' The stored line breaks are what separate lines on output, since Print adds none.
-                    currentMaterial = currentMaterial & currentLine & Chr(13) & Chr(10)
+                    currentMaterial = currentMaterial & currentLine & vbCrLf
 
                     ' Ends a final chunk that has no closing brace, and that chunk is still kept.
                     If EOF(1) = True Then
