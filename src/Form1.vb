@@ -163,10 +163,10 @@ Public Class Form1
         ' Opening for output truncates the file, which is why it is closed for reading first.
         FileOpen(1, tbxMaterial.Text, OpenMode.Output, OpenAccess.Default)
 
-        Dim strCurrentString As String
+        Dim material As String
 
-        For Each strCurrentString In materialList
-            Print(1, strCurrentString)
+        For Each material In materialList
+            Print(1, material)
         Next
 
         FileClose(1)
